@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeFile="bulkimport.aspx.vb" Inherits="admin_passwords_bulkimport" ViewStateEncryptionMode="Always" AsyncTimeout="3600" EnableSessionState="True" %>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="bulkimport.aspx.vb" Inherits="admin_passwords_bulkimport" ViewStateEncryptionMode="Always" AsyncTimeout="3600" EnableSessionState="True" %>
 
 <!DOCTYPE html>
 
