@@ -9,11 +9,9 @@ Namespace Telerik.Web.UI
         <PersistenceMode(PersistenceMode.InnerProperty)>
         Public Property Items As New List(Of RadComboBoxItem)
 
-        Protected Overrides ReadOnly Property TagKey As HtmlTextWriterTag
-            Get
-                Return HtmlTextWriterTag.Select
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(HtmlTextWriterTag.Select)
+        End Sub
 
         Protected Overrides Sub AddAttributesToRender(writer As HtmlTextWriter)
             writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID)

@@ -22,11 +22,9 @@ Namespace Telerik.Web.UI
         <PersistenceMode(PersistenceMode.InnerProperty)>
         Public Property FilterMenu As New GridSettings
 
-        Protected Overrides ReadOnly Property TagKey As HtmlTextWriterTag
-            Get
-                Return HtmlTextWriterTag.Div
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(HtmlTextWriterTag.Div)
+        End Sub
 
         Protected Overrides Sub OnPreRender(e As EventArgs)
             MyBase.OnPreRender(e)

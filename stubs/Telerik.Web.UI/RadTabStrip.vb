@@ -23,11 +23,9 @@ Namespace Telerik.Web.UI
         Public Property MultiPageID As String = ""
         Public Property SelectedIndex As Integer
 
-        Protected Overrides ReadOnly Property TagKey As HtmlTextWriterTag
-            Get
-                Return HtmlTextWriterTag.Div
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(HtmlTextWriterTag.Div)
+        End Sub
 
         Private ReadOnly Property MultiPage As RadMultiPage
             Get
@@ -89,11 +87,9 @@ Namespace Telerik.Web.UI
 
         Public Property SelectedIndex As Integer
 
-        Protected Overrides ReadOnly Property TagKey As HtmlTextWriterTag
-            Get
-                Return HtmlTextWriterTag.Div
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(HtmlTextWriterTag.Div)
+        End Sub
 
         Protected Overrides Sub RenderContents(writer As HtmlTextWriter)
             Dim index As Integer = 0

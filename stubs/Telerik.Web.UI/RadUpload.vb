@@ -14,11 +14,9 @@ Namespace Telerik.Web.UI
         Public ReadOnly Property UploadedFiles As New List(Of UploadedFile)
         Public ReadOnly Property InvalidFiles As New List(Of UploadedFile)
 
-        Protected Overrides ReadOnly Property TagKey As HtmlTextWriterTag
-            Get
-                Return HtmlTextWriterTag.Input
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(HtmlTextWriterTag.Input)
+        End Sub
 
         Protected Overrides Sub AddAttributesToRender(writer As HtmlTextWriter)
             writer.AddAttribute(HtmlTextWriterAttribute.Type, "file")
