@@ -126,7 +126,7 @@ Namespace Passwordstate
 
         Private Shared Sub ShowReport(ByVal message As String)
             Dim page As Page = CType(HttpContext.Current.Handler, Page)
-            page.ClientScript.RegisterStartupScript(GetType(Password), "BulkPasswordImport", "alert(" & HttpUtility.JavaScriptStringEncode(message, True) & ");", True)
+            page.ClientScript.RegisterStartupScript(GetType(Password), "BulkPasswordImport" & Guid.NewGuid().ToString(), "alert(" & HttpUtility.JavaScriptStringEncode(message, True) & ");", True)
         End Sub
 
     End Class

@@ -165,15 +165,12 @@ Partial Class admin_passwords_bulkimport
             repeaterResults.DataSource = RadUpload1.UploadedFiles
             repeaterResults.DataBind()
 
-            ' Each pass overwrites validFiles, so only the last uploaded file's name reaches the
-            ' import.
             For Each file In RadUpload1.UploadedFiles
                 files = Server.MapPath("~/Upload")
                 validFiles = file.GetName
+                ' False is the only difference from TestImportButton_Click, which passes True.
+                Password.BulkPasswordImport(validFiles, False)
             Next
-
-            ' False is the only difference from TestImportButton_Click, which passes True.
-            Password.BulkPasswordImport(validFiles, False)
 
         End If
 
@@ -197,9 +194,8 @@ Partial Class admin_passwords_bulkimport
             For Each file In RadUpload1.UploadedFiles
                 files = Server.MapPath("~/Upload")
                 validFiles = file.GetName
+                Password.BulkPasswordImport(validFiles, True)
             Next
-
-            Password.BulkPasswordImport(validFiles, True)
 
         End If
 

@@ -24,18 +24,18 @@ Public Class Site
         Return Keep(_client.GetAsync(Url).Result)
     End Function
 
-    ''' <summary>What __doPostBack(target) sends, with a file in the upload control when fileName is given.</summary>
-    Public Function PostBack(target As String, Optional fileName As String = Nothing, Optional fileText As String = "") As HttpResponseMessage
+    ''' <summary>What __doPostBack(target) sends, with a file in the upload control for each pair of name and text in files.</summary>
+    Public Function PostBack(target As String, ParamArray files As String()) As HttpResponseMessage
         Dim form As New MultipartFormDataContent
         For Each field As Match In Regex.Matches(Html, "<input type=""hidden""[^>]*? name=""([^""]*)""[^>]*? value=""([^""]*)""")
             If field.Groups(1).Value <> "__EVENTTARGET" Then form.Add(New StringContent(WebUtility.HtmlDecode(field.Groups(2).Value)), field.Groups(1).Value)
         Next
         form.Add(New StringContent(target), "__EVENTTARGET")
-        If fileName IsNot Nothing Then
-            Dim file As New ByteArrayContent(Encoding.UTF8.GetBytes(fileText))
-            file.Headers.ContentType = New MediaTypeHeaderValue(If(fileName.EndsWith(".csv"), "text/csv", "text/plain"))
-            form.Add(file, "RadUpload1", fileName)
-        End If
+        For index As Integer = 0 To files.Length - 1 Step 2
+            Dim file As New ByteArrayContent(Encoding.UTF8.GetBytes(files(index + 1)))
+            file.Headers.ContentType = New MediaTypeHeaderValue(If(files(index).EndsWith(".csv"), "text/csv", "text/plain"))
+            form.Add(file, "RadUpload1", files(index))
+        Next
         Return Keep(_client.PostAsync(Url, form).Result)
     End Function
 
