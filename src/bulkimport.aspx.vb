@@ -213,9 +213,7 @@ Partial Class admin_passwords_bulkimport
         Dim fileName As String = Path.Combine(targetFolder, fileToSave.GetNameWithoutExtension() + counter.ToString() + fileToSave.GetExtension())
 
         While File.Exists(fileName)
-            ' Only the increment has an effect: counter goes up by one on each pass until a free
-            ' name is found.
-            Math.Max(Threading.Interlocked.Increment(counter), counter - 1)
+            counter += 1
 
             fileName = Path.Combine(targetFolder, fileToSave.GetNameWithoutExtension() + counter.ToString() + fileToSave.GetExtension())
         End While
