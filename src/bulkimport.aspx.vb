@@ -34,10 +34,7 @@ Partial Class admin_passwords_bulkimport
     Protected Sub RadGrid1_NeedDataSource(ByVal sender As Object, _
      ByVal e As Telerik.Web.UI.GridNeedDataSourceEventArgs) Handles RadGrid1.NeedDataSource
 
-        Dim dt As DataTable
-
         Dim dtColumns As New DataTable
-        dt = New DataTable
 
         dtColumns.Columns.Add("ColumnName")
         dtColumns.Columns.Add("Size")
@@ -111,7 +108,6 @@ Partial Class admin_passwords_bulkimport
 
     Protected Sub GenerateButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GenerateButton.Click
 
-        Dim i As Integer = 0
         ' Bound 18 gives 19 names, indices 0 to 18, in the same order as the rows of the RadGrid1
         ' table.
         Dim arrReturnResults(18) As String
@@ -151,7 +147,7 @@ Partial Class admin_passwords_bulkimport
 
     Protected Sub ImportPasswordsButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImportPasswordsButton.Click
 
-        Dim files As String = "", validFiles As String = ""
+        Dim validFiles As String = ""
         Dim file As UploadedFile
 
         ' Any invalid file blocks the whole run; valid files in the same upload are not imported.
@@ -166,7 +162,6 @@ Partial Class admin_passwords_bulkimport
             repeaterResults.DataBind()
 
             For Each file In RadUpload1.UploadedFiles
-                files = Server.MapPath("~/Upload")
                 validFiles = file.GetName
                 ' False is the only difference from TestImportButton_Click, which passes True.
                 Password.BulkPasswordImport(validFiles, False)
@@ -178,7 +173,7 @@ Partial Class admin_passwords_bulkimport
 
     Protected Sub TestImportButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TestImportButton.Click
 
-        Dim files As String = "", validFiles As String = ""
+        Dim validFiles As String = ""
         Dim file As UploadedFile
 
         If RadUpload1.InvalidFiles.Count > 0 Then
@@ -192,7 +187,6 @@ Partial Class admin_passwords_bulkimport
             repeaterResults.DataBind()
 
             For Each file In RadUpload1.UploadedFiles
-                files = Server.MapPath("~/Upload")
                 validFiles = file.GetName
                 Password.BulkPasswordImport(validFiles, True)
             Next
