@@ -84,9 +84,9 @@ Namespace Passwordstate
                 End Using
 
             Catch ex As Exception
-                HttpContext.Current.Session("ErrorCode") = ex.Message.ToString
-                HttpContext.Current.Session("stacktrace") = ex.StackTrace.ToString
-                Common.AddDebugInfoData("General Error", "Error Code = " + ex.Message.ToString + ", StackTrace = " + ex.StackTrace.ToString, "Error")
+                HttpContext.Current.Session("ErrorCode") = ex.Message
+                HttpContext.Current.Session("stacktrace") = ex.StackTrace
+                Common.AddDebugInfoData("General Error", "Error Code = " + ex.Message + ", StackTrace = " + ex.StackTrace, "Error")
             End Try
         End Sub
 

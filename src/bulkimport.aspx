@@ -224,7 +224,7 @@
         </HeaderTemplate>
         <ItemTemplate>
             <%#HttpUtility.HtmlEncode(Convert.ToString(DataBinder.Eval(container.DataItem, "FileName")))%>
-            <%#Convert.ToString(DataBinder.Eval(container.DataItem, "ContentLength").ToString() & " bytes")%>
+            <%#DataBinder.Eval(container.DataItem, "ContentLength").ToString() & " bytes"%>
             <br />
         </ItemTemplate>
     </asp:repeater>
@@ -238,10 +238,10 @@
             <%#HttpUtility.HtmlEncode(Convert.ToString(DataBinder.Eval(container.DataItem, "FileName")))%>
             <br />
             File Size:
-            <%#Convert.ToString(DataBinder.Eval(container.DataItem, "ContentLength").ToString() & " bytes")%>
+            <%#DataBinder.Eval(container.DataItem, "ContentLength").ToString() & " bytes"%>
             <br />
             Mime-type:
-            <%#HttpUtility.HtmlEncode(Convert.ToString(DataBinder.Eval(container.DataItem, "ContentType").ToString()))%>
+            <%#HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "ContentType").ToString())%>
             <br />
             <br />
         </ItemTemplate>

@@ -95,9 +95,9 @@ Partial Class admin_passwords_bulkimport
         Catch ex As Exception
             ' A failure leaves the combo box filled only up to the failing row; the error is kept
             ' in session and logged.
-            HttpContext.Current.Session("ErrorCode") = ex.Message.ToString
-            HttpContext.Current.Session("stacktrace") = ex.StackTrace.ToString
-            Common.AddDebugInfoData("General Error", "Error Code = " + ex.Message.ToString + ", StackTrace = " + ex.StackTrace.ToString, "Error")
+            HttpContext.Current.Session("ErrorCode") = ex.Message
+            HttpContext.Current.Session("stacktrace") = ex.StackTrace
+            Common.AddDebugInfoData("General Error", "Error Code = " + ex.Message + ", StackTrace = " + ex.StackTrace, "Error")
             Exit Sub
         Finally
             ' Runs even after the Exit Sub above.
